@@ -104,6 +104,17 @@ Partial Public Class ThisAddIn
 
     End Sub
 
+    Private Sub LoadInitialSettings()
+        Dim iniFilePath As String = String.Format(
+            "{0}\DordeRex\Miridor\avo.ini",
+            Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData))
+        Dim cp As ConfigParser = New ConfigParser(iniFilePath)
+        User = cp.GetValue("Settings", "User")
+        SysDep = cp.GetValue("Settings", "SysDep")
+        SysYear = cp.GetValue("Settings", "SysYear")
+        Lg = cp.GetValue("Settings", "Lg")
+    End Sub
+
 #Region "Off-Line"
 
     Public OffLine As String = "False"
@@ -221,9 +232,9 @@ Partial Public NotInheritable Class ThisAddIn
     Inherits Global.Microsoft.Office.Tools.AddInBase
 
 #Region "Designer Generated Code (do not edit)"
-    <System.Diagnostics.DebuggerNonUserCode()> Friend WithEvents CustomTaskPanes As Global.Microsoft.Office.Tools.CustomTaskPaneCollection
-    <System.Diagnostics.DebuggerNonUserCode()> Friend WithEvents VstoSmartTags As Global.Microsoft.Office.Tools.SmartTagCollection
-    <System.Diagnostics.DebuggerNonUserCode(), System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "11.0.0.0")> Friend WithEvents Application As Global.Microsoft.Office.Interop.Excel.Application
+    Friend WithEvents CustomTaskPanes As Global.Microsoft.Office.Tools.CustomTaskPaneCollection
+    Friend WithEvents VstoSmartTags As Global.Microsoft.Office.Tools.SmartTagCollection
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "11.0.0.0")> Friend WithEvents Application As Global.Microsoft.Office.Interop.Excel.Application
     <System.Diagnostics.DebuggerNonUserCode()> _
     <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)> _
     Public Sub New(ByVal factory As Global.Microsoft.Office.Tools.Excel.ApplicationFactory, ByVal serviceProvider As System.IServiceProvider)
