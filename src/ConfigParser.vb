@@ -42,6 +42,8 @@ Namespace Global.DordeRex.Windows
             Catch ex As Exception
                 ' An unknown host, or no server named: PingException, SocketException, ArgumentNullException.
                 Return False
+            Finally
+                ping.Dispose()
             End Try
         End Function
 

@@ -144,6 +144,8 @@ Partial Public Class ThisAddIn
             End If
         Catch ex As System.Net.NetworkInformation.PingException
 
+        Finally
+            ping.Dispose()
         End Try
         Return False
     End Function
@@ -188,8 +190,9 @@ Partial Public Class ThisAddIn
             Dim wb As Object = Globals.ThisAddIn.Application.ActiveWorkbook
             Dim frm As New FrmSaveDoc("", us_code, "excel", SysDep, SysYear, Lg, wb, False, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, False)
             frm.ShowDialog()
+            frm.Dispose()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -201,10 +204,10 @@ Partial Public Class ThisAddIn
             AddHandler frm.FormClosed, AddressOf OpenIntraClosed
 
             frm.ShowDialog()
-
+            frm.Dispose()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -213,14 +216,15 @@ Partial Public Class ThisAddIn
             Dim ff As FrmOpenDoc = DirectCast(sender, FrmOpenDoc)
 
             If Not String.IsNullOrEmpty(ff.FullPath) Then
-                Dim openAct As New Process
-                openAct.StartInfo.FileName = ff.FullPath
-                openAct.Start()
+                Using openAct As New Process
+                    openAct.StartInfo.FileName = ff.FullPath
+                    openAct.Start()
+                End Using
             Else
-                Application.ActiveWorkbook.Activate()
+                Application.ActiveWorkbook?.Activate()
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 

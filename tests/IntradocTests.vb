@@ -53,6 +53,7 @@ Public Class IntradocTests
                                          list.SelectedItem = "b.XLS"
                                          f.AcceptButton.PerformClick()
                                      End Sub,
+                                     Sub(message) message.Close(), ' Mono can't launch the document, and the add-in says so.
                                      Sub(f)
                                          opened.Add(DirectCast(f, FrmOpenDoc))
                                          ' The host's window shows no workbook until one is activated.
