@@ -9,7 +9,6 @@ Public Class HostWindow
     Inherits Form
 
     Public ReadOnly AddIn As AddInBase
-    Public ReadOnly Workbook As Excel.Workbook
     Public Ribbon As IRibbonExtensibility
 
     Private ReadOnly ribbonBar As New FlowLayoutPanel
@@ -18,13 +17,13 @@ Public Class HostWindow
     ''' Creates the class of the add-in's assembly marked with StartupObjectAttribute, then loads and starts it.
     ''' </summary>
     Public Sub New(ByVal addInPath As String, ByVal workbookPath As String)
-        Workbook = New Excel.Workbook(Path.GetFullPath(workbookPath), Me)
-        Workbook.Activate()
+        Dim workbook As New Excel.Workbook(Path.GetFullPath(workbookPath), Me)
+        workbook.Activate()
         ribbonBar.Dock = DockStyle.Fill
         Controls.Add(ribbonBar)
 
         Dim services As New ServiceContainer()
-        services.AddService(GetType(Excel.Application), New Excel.Application(Workbook, Me))
+        services.AddService(GetType(Excel.Application), New Excel.Application(workbook, Me))
         Dim addInType As Type = Assembly.LoadFrom(addInPath).GetTypes().First(Function(t) t.IsDefined(GetType(StartupObjectAttribute), False))
         AddIn = DirectCast(Activator.CreateInstance(addInType, New Microsoft.Office.Tools.Excel.ApplicationFactory(), services), AddInBase)
         AddIn.Load()

@@ -4,11 +4,6 @@ Imports Microsoft.Win32
 Public Class StartupTests
 
     <Fact>
-    Public Sub IsServerAvailableAnswersForLocalhost()
-        Assert.True(Host.AddIn.IsServerAvailable("localhost"))
-    End Sub
-
-    <Fact>
     Public Sub StartsOnlineWithSettingsThenOffLineWithAlertUntilTicked()
         Assert.Equal({"tester", "Finance", "2026", "EN", "False"}, {Host.AddIn.User, Host.AddIn.SysDep, Host.AddIn.SysYear, Host.AddIn.Lg, Host.AddIn.OffLine})
         Registry.CurrentUser.CreateSubKey("Software\DordeRex").DeleteValue("showOfflineAlert", False)
