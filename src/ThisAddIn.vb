@@ -198,7 +198,6 @@ Partial Public Class ThisAddIn
 
     Private Sub ShowOpenIntradoc()
         Try
-            Dim wb As Object = Globals.ThisAddIn.Application.ActiveWindow
             Dim frm As New FrmOpenDoc(User, "excel", SysDep, SysYear, Lg, Nothing, ".xls;.xlsx")
 
             AddHandler frm.FormClosed, AddressOf OpenIntraClosed

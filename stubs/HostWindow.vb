@@ -23,7 +23,7 @@ Public Class HostWindow
         Controls.Add(ribbonBar)
 
         Dim services As New ServiceContainer()
-        services.AddService(GetType(Excel.Application), New Excel.Application(workbook, Me))
+        services.AddService(GetType(Excel.Application), New Excel.Application(workbook))
         Dim addInType As Type = Assembly.LoadFrom(addInPath).GetTypes().First(Function(t) t.IsDefined(GetType(StartupObjectAttribute), False))
         AddIn = DirectCast(Activator.CreateInstance(addInType, New Microsoft.Office.Tools.Excel.ApplicationFactory(), services), AddInBase)
         AddIn.Load()

@@ -15,16 +15,14 @@ End Namespace
 Namespace Global.Microsoft.Office.Interop.Excel
 
     ''' <summary>
-    ''' Excel as the add-in sees it: the host's window and the workbook open in it.
+    ''' Excel as the add-in sees it: the workbook open in the host's window.
     ''' </summary>
     Public Class Application
 
         Public ReadOnly Property ActiveWorkbook As Workbook
-        Public ReadOnly Property ActiveWindow As Form
 
-        Public Sub New(ByVal workbook As Workbook, ByVal window As Form)
+        Public Sub New(ByVal workbook As Workbook)
             ActiveWorkbook = workbook
-            ActiveWindow = window
         End Sub
     End Class
 
