@@ -37,7 +37,7 @@ Friend Module Host
 End Module
 
 ''' <summary>
-''' Answers the modal dialogs that a job opens, in turn: each step gets the newest modal form once it
+''' Answers the modal dialogs that the add-in opens, in turn: each step gets the newest modal form once it
 ''' shows; a dialog with no step left is closed. Seen names the type of each dialog met.
 ''' </summary>
 Friend Class Dialogs
